@@ -181,7 +181,7 @@ Public Class Prn
     Public Function DOPEN(ByRef msg As String, printerset As String)
         Select Case printerset
             Case "EPSON", "NPI", "CITIZEN"
-                msg = ChrW(27) & ChrW(112) & ChrW(0) & Chr(&H150) & Chr(&H255) '50MS
+                msg = ChrW(27) & ChrW(112) & ChrW(0) & ChrW(25) & ChrW(25) '50MS
             Case "STAR"
                 msg = ""
         End Select
@@ -283,7 +283,7 @@ Public Class Prn
             Case "NPI"
                 msg = ChrW(29) & ChrW(&H62) & ChrW(&H7)         'CODE128
             Case "STAR"
-                msg = ChrW(27) & "b" & ChrW(&H8) & ChrW(&H1)         'CODE128
+                msg = ChrW(27) & "b" & ChrW(&H6) & ChrW(&H1)         'CODE128
         End Select
         Return msg
     End Function

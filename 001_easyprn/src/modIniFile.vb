@@ -4,8 +4,6 @@ Imports System.Text
 Module modIniFile
 
 
-    Declare Auto Function GetPrivateProfileString Lib "KERNEL32.DLL" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder, ByVal nSize As Integer, ByVal iniFilename As String) As Integer
-    Declare Auto Function WritePrivateProfileString Lib "KERNEL32.DLL" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
     Declare Auto Function GetPrivateProfileInt Lib "KERNEL32.DLL" (lpApplicationName As String, ByVal lpKeyName As String, nDefault As Integer, ByVal lpFileName As String) As Integer
 
     Public pathIni As String

@@ -1,0 +1,31 @@
+/* Stand-in for a serial port's modem lines (DTR, RTS, CTS...): a pseudo-terminal has none, so it refuses
+ * TIOCMGET, TIOCMSET, TIOCMBIS and TIOCMBIC with ENOTTY and Mono's SerialPort.Open fails. Loaded with
+ * LD_PRELOAD, this answers those four with success where the device refuses them (TIOCMGET reports no
+ * lines set) and passes every other ioctl on unchanged. */
+#define _GNU_SOURCE
+#include <dlfcn.h>
+#include <errno.h>
+#include <stdarg.h>
+#include <sys/ioctl.h>
+
+int ioctl(int fd, unsigned long request, ...)
+{
+    static int (*real_ioctl)(int, unsigned long, void *);
+    va_list ap;
+    void *arg;
+    int rc;
+
+    va_start(ap, request);
+    arg = va_arg(ap, void *);
+    va_end(ap);
+    if (!real_ioctl)
+        real_ioctl = (int (*)(int, unsigned long, void *))dlsym(RTLD_NEXT, "ioctl");
+    rc = real_ioctl(fd, request, arg);
+    if (rc == -1 && errno == ENOTTY &&
+        (request == TIOCMGET || request == TIOCMSET || request == TIOCMBIS || request == TIOCMBIC)) {
+        if (request == TIOCMGET)
+            *(int *)arg = 0;
+        return 0;
+    }
+    return rc;
+}
