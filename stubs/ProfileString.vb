@@ -29,20 +29,16 @@ Module ProfileString
         Dim lines As New List(Of String)
         If File.Exists(lpFileName) Then lines.AddRange(File.ReadAllLines(lpFileName))
         Dim header As String = "[" & lpApplicationName & "]"
-        Dim start As Integer = lines.IndexOf(header)
-        If start < 0 Then
+        Dim entry As String = lpKeyName & "=" & lpString
+        Dim i As Integer = lines.IndexOf(header) + 1
+        If i = 0 Then
             lines.Add(header)
-            lines.Add(lpKeyName & "=" & lpString)
+            lines.Add(entry)
         Else
-            Dim i As Integer = start + 1
             Do While i < lines.Count AndAlso Not lines(i).StartsWith("[") AndAlso Not lines(i).StartsWith(lpKeyName & "=")
                 i += 1
             Loop
-            If i < lines.Count AndAlso lines(i).StartsWith(lpKeyName & "=") Then
-                lines(i) = lpKeyName & "=" & lpString
-            Else
-                lines.Insert(i, lpKeyName & "=" & lpString)
-            End If
+            If i < lines.Count AndAlso Not lines(i).StartsWith("[") Then lines(i) = entry Else lines.Insert(i, entry)
         End If
         File.WriteAllLines(lpFileName, lines)
         Return 1
