@@ -88,4 +88,33 @@ Public Class FormTests
         Assert.EndsWith(ChrW(27) & "d" & ChrW(1), coupon)
     End Sub
 
+    <Fact>
+    Public Sub UnusableBoxesShowAMessageAndSendNothing()
+        ' IP address, port (Nothing: the listener's), and the message that must be shown.
+        For Each boxes As String() In {New String() {"127.0.0.1", "", "ポート番号"},
+                                       New String() {"127.0.0.1", "70000", "通信エラー"},
+                                       New String() {"", Nothing, "通信エラー"}}
+            Dim shown As String = ""
+            Dim received As Byte() = Printer.Tcp(Sub(port)
+                                                     Using form As New easyprnSample()
+                                                         form.Show()
+                                                         form.TextBox1.Text = boxes(0)
+                                                         form.TextBox2.Text = If(boxes(1), port.ToString())
+                                                         form.Button1.PerformClick()
+                                                     End Using
+                                                 End Sub, shown)
+            Assert.Null(received)
+            Assert.Contains(boxes(2), shown)
+        Next
+        Dim serial As String = Printer.Dialogs(Sub()
+                                                   Using form As New easyprnSample()
+                                                       form.Show()
+                                                       form.TabControl1.SelectedIndex = 1
+                                                       form.TextBox4.Text = ""
+                                                       form.Button1.PerformClick()
+                                                   End Using
+                                               End Sub)
+        Assert.Contains("ボーレート", serial)
+    End Sub
+
 End Class

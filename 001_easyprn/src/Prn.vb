@@ -381,6 +381,10 @@ Public Class Prn
                 MsgBox("通信エラー" & vbCrLf & "[NullException]" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
             Catch ex As SocketException
                 MsgBox("通信エラー" & vbCrLf & "[SocketException]" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
+            Catch ex As FormatException
+                MsgBox("通信エラー" & vbCrLf & "[FormatException]" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
+            Catch ex As ArgumentOutOfRangeException
+                MsgBox("通信エラー" & vbCrLf & "[OutOfRangeException]" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
             End Try
 
             Return sendResult

@@ -262,9 +262,13 @@ Public Class easyprnSample
         If TabControl1.SelectedIndex = 0 Then
             'ソケット通信
             mIp = TextBox1.Text
-            ' CType throws on empty or non-numeric text. Nothing here catches it, so the exception
-            ' leaves the click handler before anything is sent.
-            mPort = CType(TextBox2.Text, Integer)
+            ' CType throws on empty or non-numeric text: the message is shown and nothing is sent.
+            Try
+                mPort = CType(TextBox2.Text, Integer)
+            Catch ex As Exception
+                MsgBox("ポート番号が正しくありません", MsgBoxStyle.Exclamation)
+                Exit Sub
+            End Try
 
             'IPとポート番号をAPIにセット
             Prn.IpSet = mIp
@@ -279,8 +283,13 @@ Public Class easyprnSample
             'シリアル通信
 
             comno = TextBox3.Text
-            ' Same conversion rule as the port: bad text throws before ComSet or BRSet is touched.
-            baudrate = CType(TextBox4.Text, Integer)
+            ' Same conversion rule as the port: bad text shows the message before ComSet or BRSet is touched.
+            Try
+                baudrate = CType(TextBox4.Text, Integer)
+            Catch ex As Exception
+                MsgBox("ボーレートが正しくありません", MsgBoxStyle.Exclamation)
+                Exit Sub
+            End Try
 
             'COM番号とボーレートをAPIにセット
             Prn.ComSet = comno
